@@ -240,6 +240,7 @@ Public Class fKTXP
             NewLog("正在处理，请稍候...")
         Else
             NewLog("正在连接到 " & txtSourcePage.Text & " ...")
+            ClearControls()
             ' Controls are disabled before the request starts and re-enabled in
             ' WC_DownloadDataCompleted.
             EnableControls(False)
