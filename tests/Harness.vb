@@ -7,6 +7,8 @@ Friend Module Harness
     Private m_Sites As Process
     Private m_Port As Integer
     Private m_Program As Thread
+    Private ReadOnly m_Ended As New ManualResetEvent(False)
+    Private ReadOnly m_Restart As New AutoResetEvent(False)
     Private m_Main As fMain
 
     Private Sub StartSites()
@@ -22,24 +24,43 @@ Friend Module Harness
         Assert.True(WaitUntil(Function() m_Sites.StandardOutput.ReadLine() IsNot Nothing))
     End Sub
 
-    ''' <summary>The running program's main form; starts the program when it is not running.</summary>
+    ''' <summary>
+    ''' The running program's main form; starts the program when it is not running. The program
+    ''' always runs on the same thread: Mono posts download completions to the first thread that ran
+    ''' a form, so a new program thread would never see them.
+    ''' </summary>
     Public Function MainForm() As fMain
         StartSites()
-        If m_Program Is Nothing OrElse Not m_Program.IsAlive Then
-            m_Main = Nothing
-            m_Program = New Thread(Sub() GetType(fMain).Assembly.EntryPoint.Invoke(Nothing, New Object() {New String() {}}))
+        If m_Program Is Nothing Then
+            m_Program = New Thread(Sub()
+                                       Do
+                                           GetType(fMain).Assembly.EntryPoint.Invoke(Nothing, New Object() {New String() {}})
+                                           ' The hidden site windows go with the program, as they do when its process ends.
+                                           For Each form As Form In Application.OpenForms.Cast(Of Form).ToArray
+                                               form.Dispose()
+                                           Next
+                                           m_Ended.Set()
+                                           m_Restart.WaitOne()
+                                       Loop
+                                   End Sub) With {.IsBackground = True}
             m_Program.SetApartmentState(ApartmentState.STA)
             m_Program.Start()
-            Assert.True(WaitUntil(Function()
-                                      m_Main = Application.OpenForms.OfType(Of fMain).FirstOrDefault(Function(f) f.IsHandleCreated AndAlso f.Visible)
-                                      Return m_Main IsNot Nothing
-                                  End Function))
+        ElseIf m_Ended.WaitOne(0) Then
+            m_Ended.Reset()
+            m_Restart.Set()
+        Else
+            Return m_Main
         End If
+        m_Main = Nothing
+        Assert.True(WaitUntil(Function()
+                                  m_Main = Application.OpenForms.OfType(Of fMain).FirstOrDefault(Function(f) f.IsHandleCreated AndAlso f.Visible)
+                                  Return m_Main IsNot Nothing
+                              End Function))
         Return m_Main
     End Function
 
     Public Function ProgramEnded() As Boolean
-        Return m_Program.Join(10000)
+        Return m_Ended.WaitOne(10000)
     End Function
 
     ''' <summary>Runs the code on the program's thread and waits for it.</summary>
@@ -90,11 +111,46 @@ Friend Module Harness
         Return New TcpClient("127.0.0.1", m_Port)
     End Function
 
-    ''' <summary>Clicks the button when it is enabled, then waits until the download it starts has ended.</summary>
-    Public Sub ClickAndWait(ByVal button As Button, ByVal cancel As Button)
+    Public Sub Click(ByVal button As Button)
         Ui(Sub() button.PerformClick())
-        Assert.True(WaitUntil(Function() Ui(Function() button.Enabled AndAlso Not cancel.Enabled)))
     End Sub
+
+    ''' <summary>Waits until the running download has ended and the buttons are back.</summary>
+    Public Sub AwaitDownload(ByVal connect As Button, ByVal cancel As Button)
+        Assert.True(WaitUntil(Function() Ui(Function() connect.Enabled AndAlso Not cancel.Enabled)))
+    End Sub
+
+    Public Function LastLog(ByVal log As TextBox) As String
+        Return Ui(Function() log.Lines.Last(Function(line) line.Length > 0))
+    End Function
+
+    Public Function LoadDmhyPage(ByVal page As Integer) As fDMHY
+        Dim form As fDMHY = Dmhy()
+        Ui(Sub() form.txtPageNumber.Value = page)
+        Click(form.cmdConnect)
+        AwaitDownload(form.cmdConnect, form.cmdCancelAll)
+        Return form
+    End Function
+
+    Public Function LoadKtxpShows() As fKTXP
+        Dim form As fKTXP = Ktxp()
+        Click(form.cmdConnect)
+        AwaitDownload(form.cmdConnect, form.cmdCancelAll)
+        Return form
+    End Function
+
+    ''' <summary>Lists the torrents of the show at this index, double-clicked as a user does.</summary>
+    Public Function LoadKtxpShow(ByVal index As Integer) As fKTXP
+        Dim form As fKTXP = LoadKtxpShows()
+        Ui(Sub() form.lstPrograms.SelectedIndex = index)
+        Raise(form.lstPrograms, "OnMouseDoubleClick", New MouseEventArgs(MouseButtons.Left, 2, 5, 5, 0))
+        AwaitDownload(form.cmdConnect, form.cmdCancelAll)
+        Return form
+    End Function
+
+    Public Function Row(ByVal list As ListView, ByVal index As Integer) As String()
+        Return Ui(Function() list.Items(index).SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(cell) cell.Text).ToArray)
+    End Function
 
     ''' <summary>Closes the message box that confirms a copy, and returns what the clipboard holds.</summary>
     Public Function ConfirmCopy(ByVal click As Action) As String
