@@ -13,11 +13,7 @@ Public Class DmhyTests
     <Fact>
     Public Sub CancelStopsTheRunningDownload()
         Dim form As fDMHY = Harness.Dmhy()
-        Using HoldSites()
-            Click(form.cmdConnect)
-            Click(form.cmdCancelAll)
-            AwaitDownload(form.cmdConnect, form.cmdCancelAll)
-        End Using
+        CancelRunningDownload(form.cmdConnect, form.cmdCancelAll)
         Assert.EndsWith("操作已取消。", LastLog(form.txtMessage))
     End Sub
 

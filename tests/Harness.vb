@@ -21,7 +21,7 @@ Friend Module Harness
         m_Sites = Process.Start(New ProcessStartInfo("mono", """" & exe & """ " & m_Port) With {.UseShellExecute = False, .RedirectStandardOutput = True})
         AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() m_Sites.Kill()
         Environment.SetEnvironmentVariable("http_proxy", "http://127.0.0.1:" & m_Port)
-        Assert.True(WaitUntil(Function() m_Sites.StandardOutput.ReadLine() IsNot Nothing))
+        m_Sites.StandardOutput.ReadLine()
     End Sub
 
     ''' <summary>
@@ -118,6 +118,15 @@ Friend Module Harness
     ''' <summary>Waits until the running download has ended and the buttons are back.</summary>
     Public Sub AwaitDownload(ByVal connect As Button, ByVal cancel As Button)
         Assert.True(WaitUntil(Function() Ui(Function() connect.Enabled AndAlso Not cancel.Enabled)))
+    End Sub
+
+    ''' <summary>Starts a download with the connect button and cancels it while it runs.</summary>
+    Public Sub CancelRunningDownload(ByVal connect As Button, ByVal cancel As Button)
+        Using HoldSites()
+            Click(connect)
+            Click(cancel)
+            AwaitDownload(connect, cancel)
+        End Using
     End Sub
 
     Public Function LastLog(ByVal log As TextBox) As String

@@ -51,11 +51,7 @@ Public Class KtxpTests
     <Fact>
     Public Sub CancelStopsTheRunningDownload()
         Dim form As fKTXP = Harness.Ktxp()
-        Using HoldSites()
-            Click(form.cmdConnect)
-            Click(form.cmdCancelAll)
-            AwaitDownload(form.cmdConnect, form.cmdCancelAll)
-        End Using
+        CancelRunningDownload(form.cmdConnect, form.cmdCancelAll)
         Assert.EndsWith("操作已取消。", LastLog(form.txtMessage))
     End Sub
 End Class
