@@ -15,11 +15,10 @@ Module Program
     Private m_Resources As New List(Of Resource)
 
     Sub Main(ByVal args As String())
-        Dim lines As String() = File.ReadAllLines(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "sites.tsv"), Encoding.UTF8)
-        For i As Integer = 0 To lines.Length - 1
-            Dim fields As String() = lines(i).Split(ControlChars.Tab)
+        For Each line As String In File.ReadAllLines(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "sites.tsv"), Encoding.UTF8)
+            Dim fields As String() = line.Split(ControlChars.Tab)
             If fields.Length = 5 Then
-                m_Resources.Add(New Resource With {.Id = i + 1, .Published = fields(0), .Show = fields(1), .Title = fields(2), .Size = fields(3), .Hash = fields(4)})
+                m_Resources.Add(New Resource With {.Id = m_Resources.Count + 1, .Published = fields(0), .Show = fields(1), .Title = fields(2), .Size = fields(3), .Hash = fields(4)})
             End If
         Next
         m_Resources = m_Resources.OrderByDescending(Function(r) r.Published).ToList
