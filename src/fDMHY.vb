@@ -308,7 +308,13 @@ Public Class fDMHY
                 m_strCurrentDescription = lvResources.SelectedItems(0).SubItems(1).Text
                 Dim URL As String = lvResources.SelectedItems(0).SubItems(3).Text
                 NewLog("正在连接到 " & lvResources.SelectedItems(0).SubItems(3).Text & " ...")
-                WC.DownloadDataAsync(New Uri(URL), DownloadTokens.ResourcePage)
+                ' A row whose title cell could not be read holds "#Error" as its address, which is
+                ' no URI: the error is logged like a failed download.
+                Try
+                    WC.DownloadDataAsync(New Uri(URL), DownloadTokens.ResourcePage)
+                Catch ex As UriFormatException
+                    NewLog(ex.Message)
+                End Try
             End If
         End If
     End Sub

@@ -27,6 +27,15 @@ Public Class DmhyTests
     End Sub
 
     <Fact>
+    Public Sub ARowWithoutAnAddressLogsTheErrorInsteadOfFetching()
+        Dim form As fDMHY = LoadDmhyPage(1)
+        ' The row as the list parser leaves it when a title cell holds no link.
+        Ui(Sub() form.lvResources.Items.Add(New ListViewItem({"#Error", "#Error", "#Error", "#Error"})).Selected = True)
+        Click(form.cmdGetMagnet)
+        Assert.Contains("URI", LastLog(form.txtMessage))
+    End Sub
+
+    <Fact>
     Public Sub CopyPutsTheMagnetLinkOnTheClipboard()
         Const LINK As String = "magnet:?xt=urn:btih:DEADBEEF00000000111111112222222233333333"
         Dim form As fDMHY = LoadDmhyPage(1)
