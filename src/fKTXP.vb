@@ -41,6 +41,10 @@ Public Class fKTXP
         lstPrograms.Items.Clear()
         lvResources.Items.Clear()
         m_colProgramLinks.Clear()
+        ' Paging reads m_colProgramLinks, so it waits for the next show list.
+        lblPage.Enabled = False
+        txtPageNumber.Enabled = False
+        cmdLoadPage.Enabled = False
     End Sub
 
     Private Sub WC_DownloadProgressChanged(ByVal sender As Object, ByVal e As System.Net.DownloadProgressChangedEventArgs)
@@ -82,10 +86,10 @@ Public Class fKTXP
                             strLink = KTXP_ROOT & strLink.Substring(6)
                             m_colProgramLinks.Add(strLink)
                         Next Elem
-                        ' Paging controls stay disabled until a show list has been parsed.
-                        lblPage.Enabled = True
-                        txtPageNumber.Enabled = True
-                        cmdLoadPage.Enabled = True
+                        ' Paging controls stay disabled until a show list with shows has been parsed.
+                        lblPage.Enabled = m_colProgramLinks.Count > 0
+                        txtPageNumber.Enabled = m_colProgramLinks.Count > 0
+                        cmdLoadPage.Enabled = m_colProgramLinks.Count > 0
                     Else
                         NewLog("An error occurred.")
                     End If
@@ -319,7 +323,12 @@ Public Class fKTXP
         If lvResources.SelectedItems.Count > 0 Then
             Dim strLink As String = lvResources.SelectedItems.Item(0).SubItems.Item(3).Text
             ' Process.Start hands the magnet URI to whatever application is registered for it.
-            System.Diagnostics.Process.Start(strLink)
+            ' Where nothing can open it (the "#Error" placeholder, say), the error is logged.
+            Try
+                System.Diagnostics.Process.Start(strLink)
+            Catch ex As System.ComponentModel.Win32Exception
+                NewLog(ex.Message)
+            End Try
         End If
     End Sub
 

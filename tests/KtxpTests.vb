@@ -50,8 +50,10 @@ Public Class KtxpTests
 
     <Fact>
     Public Sub CancelStopsTheRunningDownload()
-        Dim form As fKTXP = Harness.Ktxp()
+        Dim form As fKTXP = LoadKtxpShows()
         CancelRunningDownload(form.cmdConnect, form.cmdCancelAll)
         Assert.EndsWith("操作已取消。", LastLog(form.txtMessage))
+        ' The show list is gone, so no page of a show can be loaded.
+        Assert.False(Ui(Function() form.cmdLoadPage.Enabled))
     End Sub
 End Class
