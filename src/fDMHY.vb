@@ -258,7 +258,7 @@ Public Class fDMHY
     ''' Closing is cancelled and the form is hidden instead, so this instance and its loaded list
     ''' survive for the next show. The matching menu item in fMain is unchecked.
     ''' </summary>
-    Private Sub fKTXP_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub fDMHY_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         e.Cancel = True
         fMain.mnuSitesDMHY.Checked = False
         Me.Hide()
