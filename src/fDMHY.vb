@@ -49,7 +49,7 @@ Public Class fDMHY
     Private Sub WC_DownloadDataCompleted(ByVal sender As Object, ByVal e As System.Net.DownloadDataCompletedEventArgs)
         ' The token passed as UserState to DownloadDataAsync tells this one shared handler whether
         ' a listing page or a resource page came back.
-        Dim sp As DownloadTokens = CInt(e.UserState)
+        Dim token As DownloadTokens = CInt(e.UserState)
         Dim strContent As String = String.Empty
         If e.Cancelled = True Then
             NewLog("操作已取消。")
@@ -72,13 +72,13 @@ Public Class fDMHY
             Dim intSlash As Integer = txtSourcePage.Text.LastIndexOf("/"c)
             Dim strDir As String = txtSourcePage.Text.Substring(0, intSlash)
 
-            Select Case sp
+            Select Case token
                 Case DownloadTokens.MainPage
-                    Dim tbl1 As mshtml.IHTMLElementCollection = Doc.getElementsByTagName("tbody")
-                    If Not tbl1 Is Nothing Then
+                    Dim colTbodies As mshtml.IHTMLElementCollection = Doc.getElementsByTagName("tbody")
+                    If Not colTbodies Is Nothing Then
                         ' Uses the second tbody in document order (index 1). If the page has fewer
                         ' than two, nothing is added to the list.
-                        Dim tbody As mshtml.IHTMLElement = TryCast(tbl1.item(1I), mshtml.IHTMLElement)
+                        Dim tbody As mshtml.IHTMLElement = TryCast(colTbodies.item(1I), mshtml.IHTMLElement)
                         If Not tbody Is Nothing Then
                             Dim colRows As mshtml.IHTMLElementCollection = TryCast(tbody.children, mshtml.IHTMLElementCollection)
                             If Not colRows Is Nothing Then
@@ -118,33 +118,33 @@ Public Class fDMHY
                                             If Not thirdcol Is Nothing Then
                                                 Dim thirdcol_childs As mshtml.IHTMLElementCollection = TryCast(thirdcol.children, mshtml.IHTMLElementCollection)
                                                 If Not thirdcol_childs Is Nothing Then
-                                                    Dim opt As Integer
+                                                    Dim intLinkIndex As Integer
                                                     ' When the title cell starts with a span, the link
                                                     ' is the cell's second child; otherwise it is the
                                                     ' first.
                                                     If thirdcol_childs.length > 0I Then
-                                                        Dim div2 As mshtml.IHTMLElement = TryCast(thirdcol_childs.item(0I), mshtml.IHTMLElement)
-                                                        If Not div2 Is Nothing Then
-                                                            If String.Compare(div2.tagName, "span", True) = 0 Then
-                                                                opt = 1I
+                                                        Dim firstChild As mshtml.IHTMLElement = TryCast(thirdcol_childs.item(0I), mshtml.IHTMLElement)
+                                                        If Not firstChild Is Nothing Then
+                                                            If String.Compare(firstChild.tagName, "span", True) = 0 Then
+                                                                intLinkIndex = 1I
                                                             Else
-                                                                opt = 0I
+                                                                intLinkIndex = 0I
                                                             End If
                                                         Else
-                                                            opt = 0I
+                                                            intLinkIndex = 0I
                                                         End If
 
                                                     Else
-                                                        opt = 0I
+                                                        intLinkIndex = 0I
                                                     End If
-                                                    Dim span As mshtml.IHTMLElement = TryCast(thirdcol_childs.item(opt), mshtml.IHTMLElement)
-                                                    If Not span Is Nothing Then
-                                                        strCurrentDescription = span.innerText
+                                                    Dim lnkTitle As mshtml.IHTMLElement = TryCast(thirdcol_childs.item(intLinkIndex), mshtml.IHTMLElement)
+                                                    If Not lnkTitle Is Nothing Then
+                                                        strCurrentDescription = lnkTitle.innerText
                                                         ' Drops the first six characters of the href and
                                                         ' prefixes DMHY_ROOT. This assumes the href is
                                                         ' present and at least six characters long, because
                                                         ' Substring throws otherwise.
-                                                        strCurrentURL = TryCast(span.getAttribute("href", 0I), String)
+                                                        strCurrentURL = TryCast(lnkTitle.getAttribute("href", 0I), String)
                                                         strCurrentURL = DMHY_ROOT & strCurrentURL.Substring(6)
                                                     Else
                                                         strCurrentDescription = "#Error"
