@@ -49,7 +49,7 @@ Public Class fDMHY
     Private Sub WC_DownloadDataCompleted(ByVal sender As Object, ByVal e As System.Net.DownloadDataCompletedEventArgs)
         ' The token passed as UserState to DownloadDataAsync tells this one shared handler whether
         ' a listing page or a resource page came back.
-        Dim token As DownloadTokens = CInt(e.UserState)
+        Dim token As DownloadTokens = CType(e.UserState, DownloadTokens)
         Dim strContent As String = String.Empty
         If e.Cancelled = True Then
             NewLog("操作已取消。")
@@ -69,16 +69,13 @@ Public Class fDMHY
             Dim doc2 As mshtml.IHTMLDocument2 = Doc
             doc2.write(strContent)
 
-            Dim intSlash As Integer = txtSourcePage.Text.LastIndexOf("/"c)
-            Dim strDir As String = txtSourcePage.Text.Substring(0, intSlash)
-
             Select Case token
                 Case DownloadTokens.MainPage
                     Dim colTbodies As mshtml.IHTMLElementCollection = Doc.getElementsByTagName("tbody")
                     If Not colTbodies Is Nothing Then
                         ' Uses the second tbody in document order (index 1). If the page has fewer
                         ' than two, nothing is added to the list.
-                        Dim tbody As mshtml.IHTMLElement = TryCast(colTbodies.item(1I), mshtml.IHTMLElement)
+                        Dim tbody As mshtml.IHTMLElement = TryCast(colTbodies.item(1), mshtml.IHTMLElement)
                         If Not tbody Is Nothing Then
                             Dim colRows As mshtml.IHTMLElementCollection = TryCast(tbody.children, mshtml.IHTMLElementCollection)
                             If Not colRows Is Nothing Then
@@ -96,11 +93,11 @@ Public Class fDMHY
                                             ' Cell layout read from each row: index 0 holds the
                                             ' date inside its first child, index 2 holds the title
                                             ' link, and index 4 holds the size.
-                                            Dim datecol As mshtml.IHTMLElement = TryCast(cols.item(0I), mshtml.IHTMLElement)
+                                            Dim datecol As mshtml.IHTMLElement = TryCast(cols.item(0), mshtml.IHTMLElement)
                                             If Not datecol Is Nothing Then
                                                 Dim datecol_childs As mshtml.IHTMLElementCollection = TryCast(datecol.children, mshtml.IHTMLElementCollection)
                                                 If Not datecol_childs Is Nothing Then
-                                                    Dim div As mshtml.IHTMLElement = TryCast(datecol_childs.item(0I), mshtml.IHTMLElement)
+                                                    Dim div As mshtml.IHTMLElement = TryCast(datecol_childs.item(0), mshtml.IHTMLElement)
                                                     If Not div Is Nothing Then
                                                         strDatePublished = div.innerText
                                                     Else
@@ -113,7 +110,7 @@ Public Class fDMHY
                                                 strDatePublished = "#Error"
                                             End If
 
-                                            Dim thirdcol As mshtml.IHTMLElement = TryCast(cols.item(2I), mshtml.IHTMLElement)  'DESCRIPTION
+                                            Dim thirdcol As mshtml.IHTMLElement = TryCast(cols.item(2), mshtml.IHTMLElement)  'DESCRIPTION
 
                                             If Not thirdcol Is Nothing Then
                                                 Dim thirdcol_childs As mshtml.IHTMLElementCollection = TryCast(thirdcol.children, mshtml.IHTMLElementCollection)
@@ -122,20 +119,20 @@ Public Class fDMHY
                                                     ' When the title cell starts with a span, the link
                                                     ' is the cell's second child; otherwise it is the
                                                     ' first.
-                                                    If thirdcol_childs.length > 0I Then
-                                                        Dim firstChild As mshtml.IHTMLElement = TryCast(thirdcol_childs.item(0I), mshtml.IHTMLElement)
+                                                    If thirdcol_childs.length > 0 Then
+                                                        Dim firstChild As mshtml.IHTMLElement = TryCast(thirdcol_childs.item(0), mshtml.IHTMLElement)
                                                         If Not firstChild Is Nothing Then
                                                             If String.Compare(firstChild.tagName, "span", True) = 0 Then
-                                                                intLinkIndex = 1I
+                                                                intLinkIndex = 1
                                                             Else
-                                                                intLinkIndex = 0I
+                                                                intLinkIndex = 0
                                                             End If
                                                         Else
-                                                            intLinkIndex = 0I
+                                                            intLinkIndex = 0
                                                         End If
 
                                                     Else
-                                                        intLinkIndex = 0I
+                                                        intLinkIndex = 0
                                                     End If
                                                     Dim lnkTitle As mshtml.IHTMLElement = TryCast(thirdcol_childs.item(intLinkIndex), mshtml.IHTMLElement)
                                                     If Not lnkTitle Is Nothing Then
@@ -144,7 +141,7 @@ Public Class fDMHY
                                                         ' prefixes DMHY_ROOT. This assumes the href is
                                                         ' present and at least six characters long, because
                                                         ' Substring throws otherwise.
-                                                        strCurrentURL = TryCast(lnkTitle.getAttribute("href", 0I), String)
+                                                        strCurrentURL = TryCast(lnkTitle.getAttribute("href", 0), String)
                                                         strCurrentURL = DMHY_ROOT & strCurrentURL.Substring(6)
                                                     Else
                                                         strCurrentDescription = "#Error"
@@ -159,7 +156,7 @@ Public Class fDMHY
                                                 strCurrentURL = "#Error"
                                             End If
 
-                                            Dim lastcol As mshtml.IHTMLElement = TryCast(cols.item(4I), mshtml.IHTMLElement)
+                                            Dim lastcol As mshtml.IHTMLElement = TryCast(cols.item(4), mshtml.IHTMLElement)
                                             If Not lastcol Is Nothing Then
                                                 strCurrentSize = lastcol.innerText
                                             Else
